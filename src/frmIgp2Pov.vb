@@ -40,6 +40,7 @@ Public Class frmIgp2Pov
     Private mintRenderWidth As Integer
     Private mintRenderHeight As Integer
     Private mblnIsConvertable As Boolean
+    Private Maille As New Maille
 
     Private Sub btnBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowse.Click
         Dim strInitDir As String
