@@ -62,17 +62,7 @@ Public Class Maille
     ''' The "right" way the rows hang taut and draw in to the closed pitch p1.
     ''' </summary>
     Public Function NRWiph(ByVal dblAspectRatio As Double) As Double
-        Dim dblIph As Double = 1
-        Dim dblAR2 As Double = dblAspectRatio ^ 2
-        Dim dblLocked As Double = (1 + Math.Sqrt(5)) / 2
-
-        If dblAR2 < 5 * dblLocked + 3 Then Return dblLocked
-
-        For intStep As Integer = 1 To 30
-            dblIph -= (dblIph ^ 3 + dblIph ^ 2 - dblAR2 * dblIph + dblAR2) / (3 * dblIph ^ 2 + 2 * dblIph - dblAR2)
-        Next
-
-        Return dblIph
+        Return Pitch(dblAspectRatio, 1)
     End Function
 
     Public Function NRWipv(ByVal dblAspectRatio As Double) As Double
@@ -86,7 +76,21 @@ Public Class Maille
     ''' swaps iph and ipv.
     ''' </summary>
     Public Function NWWiph(ByVal dblAspectRatio As Double) As Double
-        Dim dblIph As Double = dblAspectRatio
+        Return Pitch(dblAspectRatio, dblAspectRatio)
+    End Function
+
+    Public Function NWWipv(ByVal dblAspectRatio As Double) As Double
+        Dim dblIph As Double = NWWiph(dblAspectRatio)
+
+        Return Math.Sqrt(dblAspectRatio ^ 2 - dblIph ^ 2 / 4)
+    End Function
+
+    ''' <summary>
+    ''' Newton's method on iph^3 + iph^2 - AR^2 * iph + AR^2 = 0 reaches p1 from 1 and p2 from AR
+    ''' without overshooting, so a fixed 30 steps need no test.
+    ''' </summary>
+    Private Function Pitch(ByVal dblAspectRatio As Double, ByVal dblStart As Double) As Double
+        Dim dblIph As Double = dblStart
         Dim dblAR2 As Double = dblAspectRatio ^ 2
         Dim dblLocked As Double = (1 + Math.Sqrt(5)) / 2
 
@@ -99,11 +103,5 @@ Public Class Maille
         Next
 
         Return dblIph
-    End Function
-
-    Public Function NWWipv(ByVal dblAspectRatio As Double) As Double
-        Dim dblIph As Double = NWWiph(dblAspectRatio)
-
-        Return Math.Sqrt(dblAspectRatio ^ 2 - dblIph ^ 2 / 4)
     End Function
 End Class
