@@ -85,6 +85,7 @@ Partial Class frmIgp2Pov
         'cboWireDiaUnit
         '
         Me.cboWireDiaUnit.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cboWireDiaUnit.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboWireDiaUnit.Location = New System.Drawing.Point(218, 16)
         Me.cboWireDiaUnit.Name = "cboWireDiaUnit"
         Me.cboWireDiaUnit.Size = New System.Drawing.Size(48, 21)
@@ -127,6 +128,7 @@ Partial Class frmIgp2Pov
         'cboRingIDUnit
         '
         Me.cboRingIDUnit.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.cboRingIDUnit.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.cboRingIDUnit.Location = New System.Drawing.Point(218, 40)
         Me.cboRingIDUnit.Name = "cboRingIDUnit"
         Me.cboRingIDUnit.Size = New System.Drawing.Size(48, 21)

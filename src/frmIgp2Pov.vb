@@ -88,8 +88,8 @@ Public Class frmIgp2Pov
     End Sub
 
     ''' <summary>
-    ''' The flag is cleared first and set only after ConvertBmpToPov returns, so Render never runs
-    ''' after a failed validation.
+    ''' The flag is cleared first and set only after ConvertBmpToPov has written the scene, so Render
+    ''' never runs after a failed validation or on a picture that could not be read.
     ''' </summary>
     Private Sub btnConvert_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnConvert.Click
         mblnIsConvertable = False
@@ -100,7 +100,7 @@ Public Class frmIgp2Pov
 
         Dim strFileOut As String = CreateFileOutName(txtFileIn.Text, txtFileOut.Text)
 
-        ConvertBmpToPov(txtFileIn.Text, strFileOut)
+        If Not ConvertBmpToPov(txtFileIn.Text, strFileOut) Then Exit Sub
 
         mblnIsConvertable = True
     End Sub
@@ -123,6 +123,7 @@ Public Class frmIgp2Pov
             strExecutable = ""
         Else
             strExecutable = Convert.ToString(regKey.GetValue("", ""))
+            regKey.Close()
         End If
 
         If (strExecutable = "") Then
@@ -137,6 +138,7 @@ Public Class frmIgp2Pov
             strExecutable = ""
         Else
             strExecutable = Convert.ToString(regKey.GetValue("", ""))
+            regKey.Close()
         End If
 
         If (strExecutable = "") Then
@@ -392,6 +394,9 @@ Public Class frmIgp2Pov
         objIniReader.Section = "General"
         cboWireDiaUnit.Text = objIniReader.ReadString("WireDiaUnit")
         cboRingIDUnit.Text = objIniReader.ReadString("RingIDUnit")
+        ' A unit that is not saved or not listed gives way to the first, so that a scale is found.
+        If cboWireDiaUnit.SelectedIndex < 0 And intNumUnits >= 0 Then cboWireDiaUnit.SelectedIndex = 0
+        If cboRingIDUnit.SelectedIndex < 0 And intNumUnits >= 0 Then cboRingIDUnit.SelectedIndex = 0
         strLine = objIniReader.ReadString("FileIn")
         txtFileIn.Text = strLine
         strLine = objIniReader.ReadString("FileOut")
@@ -494,7 +499,10 @@ Public Class frmIgp2Pov
         Return strFileOut
     End Function
 
-    Private Sub ConvertBmpToPov(ByVal strFileIn As String, ByVal strFileOut As String)
+    ''' <summary>
+    ''' This gives False when the picture can't be read, so that no old scene is rendered.
+    ''' </summary>
+    Private Function ConvertBmpToPov(ByVal strFileIn As String, ByVal strFileOut As String) As Boolean
         Dim bmpIn As System.Drawing.Bitmap
         Dim dblIph As Double
         Dim dblIpv As Double
@@ -502,12 +510,15 @@ Public Class frmIgp2Pov
 
         Try
             ' Any failure to load the picture lands here, and no scene file is written.
-            bmpIn = New System.Drawing.Bitmap(System.Drawing.Image.FromFile(strFileIn))
+            ' The copy lets the file go as soon as it is read.
+            Using imgIn As System.Drawing.Image = System.Drawing.Image.FromFile(strFileIn)
+                bmpIn = New System.Drawing.Bitmap(imgIn)
+            End Using
         Catch
             MsgBox("IGP2POV was unable to read the bitmap file '" & strFileIn & _
                 "'. Please select a different file.")
 
-            Exit Sub
+            Return False
         End Try
 
         Dim dblAspectRatio As Double
@@ -756,7 +767,10 @@ Public Class frmIgp2Pov
         Next
 
         swOut.Close()
-    End Sub
+        bmpIn.Dispose()
+
+        Return True
+    End Function
 
     ''' <summary>
     ''' Text that is not a number clears the box and sets the value to 0.

@@ -38,6 +38,15 @@ Public Class FormTests
         mfrm.txtFileIn.Text = IO.Path.Combine(mstrFolder, "chain.png")
     End Sub
 
+    ''' <summary>
+    ''' A message box waits for a click, so this timer's tick closes each one that the form shows.
+    ''' </summary>
+    Private Sub CloseMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
+        For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+            If frm IsNot mfrm Then frm.Close()
+        Next
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         mfrm.Dispose()
         IO.File.WriteAllText(mstrIniFile, mstrIniText)
@@ -70,6 +79,13 @@ Public Class FormTests
         ' Text that is not a number leaves the calculated box as it was.
         mfrm.txtWireDia.Text = "abc"
         Assert.Equal("6.4", mfrm.txtRingID.Text)
+
+        ' With no unit saved, the first unit is taken, so the start and a typed value work it out.
+        mfrm.Dispose()
+        IO.File.WriteAllText(mstrIniFile, mstrIniText.Replace("Unit=mm", "Unit="))
+        mfrm = ShowForm()
+        mfrm.txtWireDia.Text = "2"
+        Assert.Equal("3.175", mfrm.txtAspectRatio.Text)
     End Sub
 
     <Fact>
@@ -125,6 +141,7 @@ Public Class FormTests
     Public Sub RenderLeavesThePictureBesideTheScene()
         Dim bmp As Bitmap = Nothing
         Dim astrScene() As String
+        Dim strPicture As String = IO.Path.Combine(mstrFolder, "chain Half Stretch.png")
         Dim prcRegister As Process = Process.Start(IO.Path.Combine(Application.StartupPath, "pvengine.exe"))
 
         prcRegister.WaitForExit()
@@ -134,7 +151,7 @@ Public Class FormTests
         ' Shell returns at once, so the picture is waited for, a minute at most.
         For intTry As Integer = 1 To 600
             Try
-                bmp = New Bitmap(IO.Path.Combine(mstrFolder, "chain Half Stretch.png"))
+                bmp = New Bitmap(strPicture)
                 Exit For
             Catch ex As Exception
                 Threading.Thread.Sleep(100)
@@ -143,5 +160,16 @@ Public Class FormTests
         astrScene = IO.File.ReadAllLines(IO.Path.Combine(mstrFolder, "chain Half Stretch.pov"))
         Assert.NotNull(bmp)
         Assert.Equal("// +w" & bmp.Width & " +h" & bmp.Height, astrScene(7))
+
+        ' A picture that can't be read stops Render, so the old scene is not rendered again.
+        bmp.Dispose()
+        IO.File.Delete(strPicture)
+        IO.File.WriteAllText(mfrm.txtFileIn.Text, "not a picture")
+        Using tmrClose As New Timer With {.Interval = 100, .Enabled = True}
+            AddHandler tmrClose.Tick, AddressOf CloseMessageBoxes
+            mfrm.btnRender.PerformClick()
+        End Using
+        Threading.Thread.Sleep(3000)
+        Assert.False(IO.File.Exists(strPicture))
     End Sub
 End Class
