@@ -52,10 +52,11 @@ Public Class Maille
         Return (NRWiph(dblAspectRatio) + NWWiph(dblAspectRatio)) / 2
     End Function
 
+    ''' <summary>
+    ''' Unpulled, the rows hang half as far apart as when pulled taut.
+    ''' </summary>
     Public Function NHSipv(ByVal dblAspectRatio As Double) As Double
-        Dim dblIph As Double = NHSiph(dblAspectRatio)
-
-        Return Math.Sqrt(dblAspectRatio ^ 2 - dblIph ^ 2 / 4) / 2
+        Return TautIpv(dblAspectRatio, NHSiph(dblAspectRatio)) / 2
     End Function
 
     ''' <summary>
@@ -66,9 +67,7 @@ Public Class Maille
     End Function
 
     Public Function NRWipv(ByVal dblAspectRatio As Double) As Double
-        Dim dblIph As Double = NRWiph(dblAspectRatio)
-
-        Return Math.Sqrt(dblAspectRatio ^ 2 - dblIph ^ 2 / 4)
+        Return TautIpv(dblAspectRatio, NRWiph(dblAspectRatio))
     End Function
 
     ''' <summary>
@@ -80,9 +79,7 @@ Public Class Maille
     End Function
 
     Public Function NWWipv(ByVal dblAspectRatio As Double) As Double
-        Dim dblIph As Double = NWWiph(dblAspectRatio)
-
-        Return Math.Sqrt(dblAspectRatio ^ 2 - dblIph ^ 2 / 4)
+        Return TautIpv(dblAspectRatio, NWWiph(dblAspectRatio))
     End Function
 
     ''' <summary>
@@ -103,5 +100,12 @@ Public Class Maille
         Next
 
         Return dblIph
+    End Function
+
+    ''' <summary>
+    ''' Rule (c): linked rings pulled taut have their centres one inner diameter apart.
+    ''' </summary>
+    Private Function TautIpv(ByVal dblAspectRatio As Double, ByVal dblIph As Double) As Double
+        Return Math.Sqrt(dblAspectRatio ^ 2 - dblIph ^ 2 / 4)
     End Function
 End Class
