@@ -290,7 +290,7 @@ Public Class frmIgp2Pov
         If dblTotal = 0 Then Exit Sub
 
         'Adjusts it for the unit of measurement currently used in the textbox.
-        If (CType(txtW, Control).Name = "txtWireDia") Then
+        If (txtW.Name = "txtWireDia") Then
             dblUnitScale = mdblUnitScales(cboWireDiaUnit.SelectedIndex)
         Else
             dblUnitScale = mdblUnitScales(cboRingIDUnit.SelectedIndex)
@@ -653,7 +653,7 @@ Public Class frmIgp2Pov
         swOut.WriteLine("// " & Now)
         swOut.WriteLine("//")
         swOut.WriteLine("// Command line switches")
-        swOut.WriteLine("// +w" & mintRenderWidth.ToString(ciUS) & " +h" & mintRenderHeight.ToString(ciUS) & "")
+        swOut.WriteLine("// +w" & mintRenderWidth.ToString(ciUS) & " +h" & mintRenderHeight.ToString(ciUS))
         swOut.WriteLine("//")
         swOut.WriteLine("#declare iph     = " & dblIph.ToString(ciUS) & ";")
         swOut.WriteLine("#declare ipv     = " & dblIpv.ToString(ciUS) & ";")
