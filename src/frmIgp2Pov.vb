@@ -47,7 +47,7 @@ Public Class frmIgp2Pov
         Dim intLen As Integer = txtFileIn.Text.Length
 
         If (intLen = 0) Then
-            strInitDir = Application.StartupPath & "\" & strInitDir
+            strInitDir = Application.StartupPath & "\"
         Else
             If (System.IO.File.Exists(txtFileIn.Text)) Then
                 strInitDir = System.IO.Path.GetDirectoryName(txtFileIn.Text)
@@ -61,7 +61,7 @@ Public Class frmIgp2Pov
                 If (dir.Exists) Then
                     strInitDir = strPath
                 Else
-                    strInitDir = Application.StartupPath & "\" & strInitDir
+                    strInitDir = Application.StartupPath & "\"
                 End If
             End If
         End If
