@@ -397,10 +397,8 @@ Public Class frmIgp2Pov
         ' A unit that is not saved or not listed gives way to the first, so that a scale is found.
         If cboWireDiaUnit.SelectedIndex < 0 And intNumUnits >= 0 Then cboWireDiaUnit.SelectedIndex = 0
         If cboRingIDUnit.SelectedIndex < 0 And intNumUnits >= 0 Then cboRingIDUnit.SelectedIndex = 0
-        strLine = objIniReader.ReadString("FileIn")
-        txtFileIn.Text = strLine
-        strLine = objIniReader.ReadString("FileOut")
-        txtFileOut.Text = strLine
+        txtFileIn.Text = objIniReader.ReadString("FileIn")
+        txtFileOut.Text = objIniReader.ReadString("FileOut")
         ValidateDouble(txtWireDia, mdblWireDia, objIniReader.ReadString("WireDia"))
         ValidateDouble(txtRingID, mdblRingID, objIniReader.ReadString("RingID"))
         ValidateDouble(txtAspectRatio, mdblAspectRatio, objIniReader.ReadString("AspectRatio"))
@@ -436,16 +434,11 @@ Public Class frmIgp2Pov
 
         objIniReader.Write("FileIn", txtFileIn.Text)
         objIniReader.Write("FileOut", txtFileOut.Text)
-        strLine = txtWireDia.Text
-        objIniReader.Write("WireDia", strLine)
-        strLine = cboWireDiaUnit.Text
-        objIniReader.Write("WireDiaUnit", strLine)
-        strLine = txtRingID.Text
-        objIniReader.Write("RingID", strLine)
-        strLine = cboRingIDUnit.Text
-        objIniReader.Write("RingIDUnit", strLine)
-        strLine = txtAspectRatio.Text
-        objIniReader.Write("AspectRatio", strLine)
+        objIniReader.Write("WireDia", txtWireDia.Text)
+        objIniReader.Write("WireDiaUnit", cboWireDiaUnit.Text)
+        objIniReader.Write("RingID", txtRingID.Text)
+        objIniReader.Write("RingIDUnit", cboRingIDUnit.Text)
+        objIniReader.Write("AspectRatio", txtAspectRatio.Text)
 
         If (optWireDia.Checked) Then
             objIniReader.Write("Calculated", "Wire Dia")
