@@ -238,14 +238,14 @@ Public Class frmIgp2Pov
     Private Sub txtRingParameter_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
         txtWireDia.Leave, txtRingID.Leave
 
-        Dim txtW As TextBox = CType(sender, TextBox)
+        Dim txt As TextBox = CType(sender, TextBox)
         Dim intSwitch As Integer
-        Dim dblTotal As Double
+        Dim dblGaugeDia As Double
         Dim strTmp As String
         Dim dblUnitScale As Double
         Dim strWireGauge As String
 
-        strTmp = txtW.Text.ToUpper
+        strTmp = txt.Text.ToUpper
 
         'Default value: No change.
         intSwitch = 0
@@ -265,7 +265,7 @@ Public Class frmIgp2Pov
 
         If intSwitch = 0 Then Exit Sub
 
-        dblTotal = 0
+        dblGaugeDia = 0
 
         strTmp = strTmp.Replace(strWireGauge, "")
 
@@ -277,27 +277,27 @@ Public Class frmIgp2Pov
             With Maille
                 Select Case intSwitch
                     Case 1
-                        dblTotal = .AWG2Dec(intWireGauge)
+                        dblGaugeDia = .AWG2Dec(intWireGauge)
                     Case 2
-                        dblTotal = .SWG2Dec(intWireGauge)
+                        dblGaugeDia = .SWG2Dec(intWireGauge)
                 End Select
             End With
         End If
 
         'Puts it in millimeters.
-        dblTotal *= 25.4
+        dblGaugeDia *= 25.4
 
-        If dblTotal = 0 Then Exit Sub
+        If dblGaugeDia = 0 Then Exit Sub
 
         'Adjusts it for the unit of measurement currently used in the textbox.
-        If (txtW.Name = "txtWireDia") Then
+        If (txt.Name = "txtWireDia") Then
             dblUnitScale = mdblUnitScales(cboWireDiaUnit.SelectedIndex)
         Else
             dblUnitScale = mdblUnitScales(cboRingIDUnit.SelectedIndex)
         End If
 
         ' Changing the text raises TextChanged, so the calculated value follows.
-        txtW.Text = (dblTotal / dblUnitScale).ToString
+        txt.Text = (dblGaugeDia / dblUnitScale).ToString
     End Sub
 
     Private Sub cboWireDiaUnit_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) _
